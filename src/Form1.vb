@@ -469,7 +469,7 @@ Public Class Form1
                 Dim rs() As String
                 Dim str As String = TextBox1.Text
                 If str.Length = 0 Then Exit Sub
-                Dim lines As String() = str.Split(vbCrLf)
+                Dim lines As String() = Split(str, vbCrLf)
                 ' One result per input line, joined with CRLF at the end.
                 ReDim rs(0 To lines.Length - 1) '多行的字符串数组，每一行对应一个拼音
                 Dim yspy As String
@@ -622,8 +622,8 @@ Public Class Form1
             Case "6.数据核查"
                 Dim Str1 As String = TextBox1.Text
                 Dim Str2 As String = TextBox2.Text
-                Dim List1() As String = Str1.Split(vbCrLf)
-                Dim List2() As String = Str2.Split(vbCrLf)
+                Dim List1() As String = Split(Str1, vbCrLf)
+                Dim List2() As String = Split(Str2, vbCrLf)
                 ' Each list must have at least 10 lines. This also keeps the progress divisors
                 ' below nonzero.
                 If List1.Length < 10 Then MsgBox("请在左边文本框中粘贴有效的多行数据列表！", MsgBoxStyle.ApplicationModal) : Exit Sub

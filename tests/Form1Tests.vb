@@ -78,4 +78,31 @@ Public Class Form1Tests
         Click("Button1")
         Assert.Equal("ZHONG ", Ctl("TextBox2").Text)
     End Sub
+
+    <Fact>
+    Public Sub PinyinGivesOneResultPerLine()
+        Pick("2.汉字取拼音")
+        Ctl("TextBox1").Text = "中国" & vbCrLf & "学"
+        CType(Ctl("ListBox2"), ListBox).SelectedIndex = 1
+        Click("Button1")
+        Assert.Equal("ZHONG GUO " & vbCrLf & "XUE ", Ctl("TextBox2").Text)
+    End Sub
+
+    <Fact>
+    Public Sub DataCheckListsMissingAndExtraValues()
+        Pick("6.数据核查")
+        Ctl("TextBox1").Text = "1" & vbCrLf & "2" & vbCrLf & "3" & vbCrLf & "4" & vbCrLf & "5" & vbCrLf & "6" & vbCrLf & "7" & vbCrLf & "8" & vbCrLf & "9" & vbCrLf & "10"
+        Ctl("TextBox2").Text = "9" & vbCrLf & "3" & vbCrLf & "11" & vbCrLf & "1" & vbCrLf & "7" & vbCrLf & "5" & vbCrLf & "2" & vbCrLf & "8" & vbCrLf & "4" & vbCrLf & "6"
+        Click("Button1")
+        Assert.Equal("缺失数据个数：1" & vbCrLf & "缺失数据列表如下：" & vbCrLf & "10", Ctl("TextBox1").Text)
+        Assert.Equal("多余数据个数：1" & vbCrLf & "多余数据列表如下：" & vbCrLf & "11", Ctl("TextBox2").Text)
+    End Sub
+
+    <Fact>
+    Public Sub DataCheckOfAShortListComparesNothing()
+        Pick("6.数据核查")
+        Ctl("TextBox1").Text = "1" & vbCrLf & "2"
+        Assert.Equal({"请在左边文本框中粘贴有效的多行数据列表！"}, Click("Button1"))
+        Assert.Equal("1" & vbCrLf & "2", Ctl("TextBox1").Text)
+    End Sub
 End Class
