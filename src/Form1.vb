@@ -398,6 +398,8 @@ Public Class Form1
                     Case "ua" : yms0 = Mid(yspy1, SZ, 1) : yms = ym.Replace("a", yms0)
                     Case "uo" : yms0 = Mid(yspy2, SZ, 1) : yms = ym.Replace("o", yms0)
                     Case "vn" : yms0 = Mid(yspy6, SZ, 1) : yms = ym.Replace("v", yms0)
+                    Case "un" : yms0 = Mid(yspy5, SZ, 1) : yms = ym.Replace("u", yms0)
+                    Case "ue" : yms0 = Mid(yspy3, SZ, 1) : yms = ym.Replace("e", yms0)
                     Case "er" : yms0 = Mid(yspy3, SZ, 1) : yms = ym.Replace("e", yms0)
                 End Select
             Case 3

@@ -71,6 +71,15 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
+    Public Sub PinyinWithTonesMarksFinalsUnAndUe()
+        Pick("2.汉字取拼音")
+        Ctl("TextBox1").Text = "云学"
+        CType(Ctl("ListBox2"), ListBox).SelectedIndex = 2
+        Click("Button1")
+        Assert.Equal("yún xué ", Ctl("TextBox2").Text)
+    End Sub
+
+    <Fact>
     Public Sub PinyinOfEmptyTextLeavesTheResult()
         Pick("2.汉字取拼音")
         Ctl("TextBox2").Text = "ZHONG "
