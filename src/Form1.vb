@@ -6,9 +6,9 @@ Imports System.IO
 ''' </summary>
 Public Class Form1
     ''' <summary>
-    ''' selFolder has no trailing backslash when it comes from a folder dialog, but keeps one when
-    ''' it is taken from a photo path. That is why renaming adds "\" and the photo tools join names
-    ''' directly.
+    ''' selFolder has no trailing separator when it comes from a folder dialog, but keeps one when
+    ''' it is taken from a photo path. That is why renaming adds the separator and the photo tools
+    ''' join names directly.
     ''' </summary>
     Dim selFile, selFolder As String
     ''' <summary>
@@ -179,7 +179,7 @@ Public Class Form1
                 Dim Folder1 As String
                 ' Copies go to a "新文件夹" subfolder of the source folder. The originals are never
                 ' moved or changed.
-                Folder1 = selFolder & "\新文件夹\"
+                Folder1 = selFolder & Path.DirectorySeparatorChar & "新文件夹" & Path.DirectorySeparatorChar
                 If Not Directory.Exists(Folder1) Then
                     Try
                         Directory.CreateDirectory(Folder1) '创建目录
@@ -226,7 +226,7 @@ Public Class Form1
                 ' least as many lines as the left.
                 For i = 0 To OldList1.Length - 1
                     fp1 = OldList1(i) : fp1 = fp1.Replace(vbCr, "")
-                    fp2 = selFolder & "\" & fp1
+                    fp2 = selFolder & Path.DirectorySeparatorChar & fp1
                     fp1 = NewList1(i) : fp1 = fp1.Replace(vbCr, "")
                     fp1 = Folder1 & fp1
                     ' A missing source is listed bare. An existing target is not overwritten and
@@ -263,7 +263,7 @@ Public Class Form1
                 ' removed: "C:\a\x.txt" → "x.txt".
                 Dim files As String() = Directory.GetFiles(selFolder)
                 Str = Join(files.ToArray, vbCrLf)
-                Str = Str.Replace(selFolder & "\", "")
+                Str = Str.Replace(selFolder & Path.DirectorySeparatorChar, "")
                 TextBox1.Text = Str
             Case "4.照片裁剪"
                 ' If both corners share a row or column, W or H is 0 and the Bitmap constructor
@@ -280,8 +280,8 @@ Public Class Form1
                 PictureBox2.Image = Nothing
                 PictureBox2.Image = Image.FromStream(M)
 
-                ' selFolder ends in "\" here: "D:\p\a.jpg" → "D:\p\裁剪的-a.jpg".
-                Dim FilePath As String = selFolder & "裁剪的-" & Mid(selFile, InStrRev(selFile, "\") + 1)
+                ' selFolder ends in the separator here: "D:\p\a.jpg" → "D:\p\裁剪的-a.jpg".
+                Dim FilePath As String = selFolder & "裁剪的-" & Mid(selFile, InStrRev(selFile, Path.DirectorySeparatorChar) + 1)
                 Try
                     ' An existing output file is left untouched with no message, and ok stays
                     ' False.
@@ -324,7 +324,7 @@ Public Class Form1
                 ' MouseDown from replacing PictureBox1.Image.
                 Dim bm As New Bitmap(PictureBox1.Image, MySize) ' 按比例缩放
                 PictureBox2.Image = bm
-                Dim fp1 As String = selFolder & "缩放的-" & Mid(selFile, InStrRev(selFile, "\") + 1)
+                Dim fp1 As String = selFolder & "缩放的-" & Mid(selFile, InStrRev(selFile, Path.DirectorySeparatorChar) + 1)
                 ' Unlike cropping, this overwrites an existing file of the same name.
                 bm.Save(fp1, System.Drawing.Imaging.ImageFormat.Jpeg)
                 MsgBox("缩放后的图片已保存到源文件夹中，名称为：" & fp1, MsgBoxStyle.ApplicationModal)
@@ -597,8 +597,8 @@ Public Class Form1
                 ofd.Title = "选择源照片文件"
                 If ofd.ShowDialog = Windows.Forms.DialogResult.OK Then
                     selFile = ofd.FileName
-                    ' Keeps the trailing backslash, which the save paths rely on.
-                    selFolder = Mid(selFile, 1, InStrRev(selFile, "\"))
+                    ' Keeps the trailing separator, which the save paths rely on.
+                    selFolder = Mid(selFile, 1, InStrRev(selFile, Path.DirectorySeparatorChar))
                     Dim MyImage As Image = Image.FromFile(selFile)
                     Dim nWidth As Integer = MyImage.Width
                     Dim nHeight As Integer = MyImage.Height
@@ -612,7 +612,7 @@ Public Class Form1
                 ofd.Title = "选择源照片文件"
                 If ofd.ShowDialog = Windows.Forms.DialogResult.OK Then
                     selFile = ofd.FileName
-                    selFolder = Mid(selFile, 1, InStrRev(selFile, "\"))
+                    selFolder = Mid(selFile, 1, InStrRev(selFile, Path.DirectorySeparatorChar))
                     PictureBox1.Image = Image.FromFile(selFile)
                     TextBox1.Text = "250"
                     TextBox2.Text = "300"

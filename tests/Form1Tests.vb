@@ -8,14 +8,37 @@
 Public Class Form1Tests
     Implements IDisposable
     ReadOnly form As New zmgj.Form1
+    ReadOnly folder As String = Path.Combine(Path.GetTempPath, Path.GetRandomFileName)
 
     Public Sub New()
         form.Show()
         Application.DoEvents()
+        Directory.CreateDirectory(folder)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         form.Close()
+        Directory.Delete(folder, True)
+    End Sub
+
+    ''' <summary>
+    ''' Sets a field as Button1_Click does after its folder or file dialog, which is modal.
+    ''' </summary>
+    Private Sub Chosen(field As String, value As Object)
+        GetType(zmgj.Form1).GetField(field, BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(form, value)
+    End Sub
+
+    ''' <summary>
+    ''' A 300×400 photo in the test folder, chosen as the photo dialog of tools 4 and 5 does.
+    ''' </summary>
+    Private Sub ChosenPhoto()
+        Dim file As String = Path.Combine(folder, "p.jpg")
+        Using bmp As New Bitmap(300, 400)
+            bmp.Save(file, Imaging.ImageFormat.Jpeg)
+        End Using
+        Chosen("selFile", file)
+        Chosen("selFolder", folder & Path.DirectorySeparatorChar)
+        CType(Ctl("PictureBox1"), PictureBox).Image = Image.FromFile(file)
     End Sub
 
     Private Function Ctl(name As String) As Control
@@ -50,6 +73,74 @@ Public Class Form1Tests
         Assert.True(form.Visible)
         Assert.Equal({"1.文件批量改名", "2.汉字取拼音", "3.提取文件名", "4.照片裁剪", "5.照片缩放", "6.数据核查"},
                      CType(Ctl("ListBox1"), ListBox).Items.Cast(Of String))
+    End Sub
+
+    <Fact>
+    Public Sub RenameCopiesIntoNewFolder()
+        Pick("1.文件批量改名")
+        For Each name In {"a.txt", "b.txt", "c.txt"}
+            File.WriteAllText(Path.Combine(folder, name), name)
+        Next
+        Chosen("selFolder", folder)
+        Ctl("Button2").Enabled = True
+        Ctl("TextBox1").Text = "a.txt" & vbCrLf & "x.txt" & vbCrLf & "b.txt"
+        Ctl("TextBox2").Text = "A1.txt" & vbCrLf & "X1.txt" & vbCrLf & "B1.txt"
+        Assert.Equal("改名完成！未成功列表：x.txt", Click("Button2").Single.TrimEnd)
+        Dim copies As String = Path.Combine(folder, "新文件夹")
+        Assert.Equal({"A1.txt", "B1.txt"}, Directory.GetFiles(copies).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f))
+        Assert.Equal("a.txt", File.ReadAllText(Path.Combine(copies, "A1.txt")))
+        Assert.Equal("b.txt", File.ReadAllText(Path.Combine(copies, "B1.txt")))
+        Assert.Equal({"a.txt", "b.txt", "c.txt"}, Directory.GetFiles(folder).Select(Function(f) File.ReadAllText(f)).OrderBy(Function(f) f))
+    End Sub
+
+    <Fact>
+    Public Sub RenameWithEmptyLeftBoxCopiesNothing()
+        Pick("1.文件批量改名")
+        File.WriteAllText(Path.Combine(folder, "a.txt"), "a")
+        Chosen("selFolder", folder)
+        Ctl("Button2").Enabled = True
+        Ctl("TextBox1").Text = ""
+        Assert.Equal({"左边文本框不能为空！"}, Click("Button2"))
+        Assert.Empty(Directory.GetFiles(Path.Combine(folder, "新文件夹")))
+    End Sub
+
+    <Fact>
+    Public Sub FileNamesOfAFolder()
+        Pick("3.提取文件名")
+        File.WriteAllText(Path.Combine(folder, "a.txt"), "")
+        File.WriteAllText(Path.Combine(folder, "b.doc"), "")
+        Chosen("selFolder", folder)
+        Ctl("Button2").Enabled = True
+        Click("Button2")
+        Assert.Equal({"a.txt", "b.doc"}, Split(Ctl("TextBox1").Text, vbCrLf).OrderBy(Function(f) f))
+    End Sub
+
+    <Fact>
+    Public Sub CropSavesTheRegionBetweenTwoClicks()
+        Pick("4.照片裁剪")
+        ChosenPhoto()
+        Dim mouseDown As MethodInfo = GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance)
+        mouseDown.Invoke(Ctl("PictureBox1"), {New MouseEventArgs(MouseButtons.Left, 1, 10, 20, 0)})
+        mouseDown.Invoke(Ctl("PictureBox1"), {New MouseEventArgs(MouseButtons.Left, 1, 60, 100, 0)})
+        Click("Button2")
+        Using saved As Image = Image.FromFile(Path.Combine(folder, "裁剪的-p.jpg"))
+            Assert.Equal(New Size(50, 80), saved.Size)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ScaleToAWidthKeepsTheBoxProportions()
+        Pick("5.照片缩放")
+        ChosenPhoto()
+        Chosen("ok", True)
+        Ctl("Button2").Enabled = True
+        Ctl("TextBox1").Text = "100"
+        Ctl("TextBox2").Text = ""
+        Click("Button2")
+        Dim box As PictureBox = Ctl("PictureBox1")
+        Using saved As Image = Image.FromFile(Path.Combine(folder, "缩放的-p.jpg"))
+            Assert.Equal(New Size(100, CInt(100 * box.Height / box.Width)), saved.Size)
+        End Using
     End Sub
 
     <Fact>
