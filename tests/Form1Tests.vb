@@ -68,6 +68,17 @@ Public Class Form1Tests
         Return texts
     End Function
 
+    ''' <summary>
+    ''' Tool 2 on the text, in the mode at that index of ListBox2: the result in TextBox2.
+    ''' </summary>
+    Private Function Pinyin(text As String, mode As Integer) As String
+        Pick("2.汉字取拼音")
+        Ctl("TextBox1").Text = text
+        CType(Ctl("ListBox2"), ListBox).SelectedIndex = mode
+        Click("Button1")
+        Return Ctl("TextBox2").Text
+    End Function
+
     <Fact>
     Public Sub StartShowsTheSixTools()
         Assert.True(form.Visible)
@@ -145,29 +156,16 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub PinyinInItsThreeModesAndLowerCase()
-        Pick("2.汉字取拼音")
-        Ctl("TextBox1").Text = "中国"
-        Dim modes As ListBox = Ctl("ListBox2")
-        modes.SelectedIndex = 0
-        Click("Button1")
-        Assert.Equal("Z G ", Ctl("TextBox2").Text)
-        modes.SelectedIndex = 1
-        Click("Button1")
-        Assert.Equal("ZHONG GUO ", Ctl("TextBox2").Text)
+        Assert.Equal("Z G ", Pinyin("中国", 0))
+        Assert.Equal("ZHONG GUO ", Pinyin("中国", 1))
         Click("Button2")
         Assert.Equal("zhong guo ", Ctl("TextBox2").Text)
-        modes.SelectedIndex = 2
-        Click("Button1")
-        Assert.Equal("zhōng/zhòng guó ", Ctl("TextBox2").Text)
+        Assert.Equal("zhōng/zhòng guó ", Pinyin("中国", 2))
     End Sub
 
     <Fact>
     Public Sub PinyinWithTonesMarksFinalsUnAndUe()
-        Pick("2.汉字取拼音")
-        Ctl("TextBox1").Text = "云学"
-        CType(Ctl("ListBox2"), ListBox).SelectedIndex = 2
-        Click("Button1")
-        Assert.Equal("yún xué ", Ctl("TextBox2").Text)
+        Assert.Equal("yún xué ", Pinyin("云学", 2))
     End Sub
 
     <Fact>
@@ -181,11 +179,7 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub PinyinGivesOneResultPerLine()
-        Pick("2.汉字取拼音")
-        Ctl("TextBox1").Text = "中国" & vbCrLf & "学"
-        CType(Ctl("ListBox2"), ListBox).SelectedIndex = 1
-        Click("Button1")
-        Assert.Equal("ZHONG GUO " & vbCrLf & "XUE ", Ctl("TextBox2").Text)
+        Assert.Equal("ZHONG GUO " & vbCrLf & "XUE ", Pinyin("中国" & vbCrLf & "学", 1))
     End Sub
 
     <Fact>
