@@ -384,10 +384,10 @@ Public Class Form1
                     ' Replace marks every occurrence of the vowel, but each listed final contains
                     ' it once.
                     Case "ei" : yms0 = Mid(yspy3, SZ, 1) : yms = ym.Replace("e", yms0)
-                    Case "ui" : yms0 = Mid(yspy5, SZ, 1) : yms = ym.Replace("u", yms0)
+                    Case "ui" : yms0 = Mid(yspy4, SZ, 1) : yms = ym.Replace("i", yms0)
                     Case "ao" : yms0 = Mid(yspy1, SZ, 1) : yms = ym.Replace("a", yms0)
                     Case "ou" : yms0 = Mid(yspy2, SZ, 1) : yms = ym.Replace("o", yms0)
-                    Case "iu" : yms0 = Mid(yspy4, SZ, 1) : yms = ym.Replace("i", yms0)
+                    Case "iu" : yms0 = Mid(yspy5, SZ, 1) : yms = ym.Replace("u", yms0)
                     Case "ie" : yms0 = Mid(yspy3, SZ, 1) : yms = ym.Replace("e", yms0)
                     Case "ve" : yms0 = Mid(yspy6, SZ, 1) : yms = ym.Replace("v", yms0)
                     Case "an" : yms0 = Mid(yspy1, SZ, 1) : yms = ym.Replace("a", yms0)
@@ -489,6 +489,7 @@ Public Class Form1
                             slen = str.Length
                             For ok = 1 To slen
                                 yspy1 = Mid(str, ok, 1)
+                                If Not ChineseChar.IsValidChar(yspy1) Then rs(oj) = rs(oj) & yspy1 & " " : Continue For
                                 oChar = New ChineseChar(yspy1)
                                 CharYM = Nothing
                                 ' Alternatives are de-duplicated on the toneless syllable, not the
@@ -529,6 +530,7 @@ Public Class Form1
                             slen = str.Length
                             For ok = 1 To slen
                                 yspy1 = Mid(str, ok, 1)
+                                If Not ChineseChar.IsValidChar(yspy1) Then rs(oj) = rs(oj) & yspy1 & " " : Continue For
                                 oChar = New ChineseChar(yspy1)
                                 CharYM = Nothing
                                 If oChar.PinyinCount > 1 Then
@@ -562,6 +564,7 @@ Public Class Form1
                             slen = str.Length
                             For ok = 1 To slen
                                 yspy1 = Mid(str, ok, 1)
+                                If Not ChineseChar.IsValidChar(yspy1) Then rs(oj) = rs(oj) & yspy1 & " " : Continue For
                                 oChar = New ChineseChar(yspy1)
                                 CharYM = Nothing
                                 ' Readings are not de-duplicated here because tones tell them

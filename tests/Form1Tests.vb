@@ -164,8 +164,15 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub PinyinWithTonesMarksFinalsUnAndUe()
-        Assert.Equal("yún xué ", Pinyin("云学", 2))
+    Public Sub PinyinWithTonesMarksTheRightVowel()
+        Assert.Equal("yún xué guì niú ", Pinyin("云学贵牛", 2))
+    End Sub
+
+    <Fact>
+    Public Sub PinyinKeepsWhatIsNotChinese()
+        Assert.Equal("Z a 1 ", Pinyin("中a1", 0))
+        Assert.Equal("ZHONG a 1 ", Pinyin("中a1", 1))
+        Assert.Equal("zhōng/zhòng a 1 ", Pinyin("中a1", 2))
     End Sub
 
     <Fact>

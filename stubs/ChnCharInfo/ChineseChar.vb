@@ -21,6 +21,13 @@ Namespace Microsoft.International.Converters.PinYinConverter
             If Not GetTable().TryGetValue(ch, list) Then Throw New NotSupportedException("不是汉字：" & ch)
         End Sub
 
+        ''' <summary>
+        ''' False for a character with no reading, which New would refuse.
+        ''' </summary>
+        Public Shared Function IsValidChar(ch As Char) As Boolean
+            Return GetTable().ContainsKey(ch)
+        End Function
+
         Public ReadOnly Property PinyinCount As Short
             Get
                 Return list.Count
