@@ -215,7 +215,7 @@ Public Class Form1
                     If OldList1.Length > 2 Then
                         MsgBox("右边文本框不能为空！", MsgBoxStyle.ApplicationModal)
                         Exit Sub
-                    ElseIf InStrRev(OldList, ".") <> (OldList.Length - 3) Then
+                    ElseIf InStrRev(NewList, ".") <> (NewList.Length - 3) Then
                         MsgBox("右边文本框中无有效的文件名！", MsgBoxStyle.ApplicationModal)
                         Exit Sub
                     End If
@@ -224,6 +224,7 @@ Public Class Form1
                 Dim fp1, fp2 As String
                 ' Line i on the left is renamed to line i on the right. The right list needs at
                 ' least as many lines as the left.
+                If NewList1.Length < OldList1.Length Then MsgBox("右边文本框中的文件名少于左边！", MsgBoxStyle.ApplicationModal) : Exit Sub
                 For i = 0 To OldList1.Length - 1
                     fp1 = OldList1(i) : fp1 = fp1.Replace(vbCr, "")
                     fp2 = selFolder & Path.DirectorySeparatorChar & fp1

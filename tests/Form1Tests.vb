@@ -105,13 +105,19 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub RenameWithEmptyLeftBoxCopiesNothing()
+    Public Sub RenameWithAnEmptyOrShortListCopiesNothing()
         Pick("1.文件批量改名")
         File.WriteAllText(Path.Combine(folder, "a.txt"), "a")
         Chosen("selFolder", folder)
         Ctl("Button2").Enabled = True
         Ctl("TextBox1").Text = ""
         Assert.Equal({"左边文本框不能为空！"}, Click("Button2"))
+        Ctl("TextBox1").Text = "a.txt"
+        Ctl("TextBox2").Text = ""
+        Assert.Equal({"右边文本框中无有效的文件名！"}, Click("Button2"))
+        Ctl("TextBox1").Text = "a.txt" & vbCrLf & "b.txt"
+        Ctl("TextBox2").Text = "A1.txt"
+        Assert.Equal({"右边文本框中的文件名少于左边！"}, Click("Button2"))
         Assert.Empty(Directory.GetFiles(Path.Combine(folder, "新文件夹")))
     End Sub
 
