@@ -18,7 +18,7 @@ Public Class Form1
     Dim P1, P2 As Point
     ''' <summary>
     ''' While True, clicks on PictureBox1 are ignored. It is set after a crop is saved and whenever
-    ''' a photo is loaded for scaling.
+    ''' a photo is loaded for scaling. Clicks are ignored too while no photo has been chosen.
     ''' </summary>
     Dim ok As Boolean
 
@@ -111,7 +111,7 @@ Public Class Form1
     ''' moves P2.
     ''' </summary>
     Private Sub PictureBox1_MouseDown(sender As Object, e As MouseEventArgs) Handles PictureBox1.MouseDown
-        If ok Then Exit Sub
+        If ok Or selFile = Nothing Then Exit Sub
         If P1.X = 0 Then
             P1.X = e.X
             P1.Y = e.Y
@@ -267,13 +267,14 @@ Public Class Form1
                 Str = Str.Replace(selFolder & Path.DirectorySeparatorChar, "")
                 TextBox1.Text = Str
             Case "4.照片裁剪"
-                ' If both corners share a row or column, W or H is 0 and the Bitmap constructor
-                ' throws.
+                ' If both corners share a row or column (a double-click sets both), W or H is 0
+                ' and there is nothing to crop.
                 Dim W As Integer = Math.Abs(P1.X - P2.X)
                 Dim H As Integer = Math.Abs(P1.Y - P2.Y)
+                If W = 0 Or H = 0 Then Exit Sub
                 Dim bmp As New Bitmap(W, H)           '新建空白图片，确定大小  
                 Dim g As Graphics = Graphics.FromImage(bmp) '声明画布  
-                Dim MyRec As New Rectangle(P1.X, P1.Y, W, H) '生成所要截取的区域 
+                Dim MyRec As New Rectangle(Math.Min(P1.X, P2.X), Math.Min(P1.Y, P2.Y), W, H) '生成所要截取的区域 
                 Dim MyRec1 As New Rectangle(0, 0, W, H) '生成所要截取的区域
                 g.DrawImage(PictureBox1.Image, MyRec1, MyRec, GraphicsUnit.Pixel) '截取选定的区域  
                 Dim M As New IO.MemoryStream '裁剪完毕用方法一
@@ -308,10 +309,10 @@ Public Class Form1
                     MsgBox("请在两个文本框中分别输入缩放宽度和高度。若只输入单项，则为比例缩放。", MsgBoxStyle.ApplicationModal)
                     Exit Sub
                 End If
-                ' Proportional scaling uses the box size, not the photo size. Width 250 → height
-                ' 250*217/158 = 343.
-                Dim OldWidth As Integer = PictureBox1.Width
-                Dim OldHeight As Integer = PictureBox1.Height
+                ' Proportional scaling keeps the photo's proportions. A 300×400 photo, width 250 →
+                ' height 250*400/300 = 333.
+                Dim OldWidth As Integer = PictureBox1.Image.Width
+                Dim OldHeight As Integer = PictureBox1.Image.Height
                 Dim MySize As New Size
                 If NewWidth > 0 And NewHeight > 0 Then
                     MySize = New Size(NewWidth, NewHeight)
@@ -606,7 +607,11 @@ Public Class Form1
                     Dim MyImage As Image = Image.FromFile(selFile)
                     Dim nWidth As Integer = MyImage.Width
                     Dim nHeight As Integer = MyImage.Height
+                    MyImage.Dispose()
                     PictureBox1.Image = Image.FromFile(selFile)
+                    ' A new photo starts with no corners and nothing to save.
+                    P1 = Point.Empty : P2 = Point.Empty
+                    Button2.Enabled = False
 
                 End If
                 ' Re-enables corner picking even if the dialog was cancelled.

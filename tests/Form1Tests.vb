@@ -29,16 +29,34 @@ Public Class Form1Tests
     End Sub
 
     ''' <summary>
-    ''' A 300×400 photo in the test folder, chosen as the photo dialog of tools 4 and 5 does.
+    ''' A 300×400 photo in the test folder, white on the left half and black on the right, chosen
+    ''' with Button1 of tool 4 or 5: the path goes in its photo dialog's name box, then Open.
     ''' </summary>
-    Private Sub ChosenPhoto()
-        Dim file As String = Path.Combine(folder, "p.jpg")
-        Using bmp As New Bitmap(300, 400)
+    Private Sub ChosenPhoto(name As String)
+        Dim file As String = Path.Combine(folder, name)
+        Using bmp As New Bitmap(300, 400), g As Graphics = Graphics.FromImage(bmp)
+            g.FillRectangle(Brushes.White, 0, 0, 150, 400)
             bmp.Save(file, Imaging.ImageFormat.Jpeg)
         End Using
-        Chosen("selFile", file)
-        Chosen("selFolder", folder & Path.DirectorySeparatorChar)
-        CType(Ctl("PictureBox1"), PictureBox).Image = Image.FromFile(file)
+        Using t As New Timer With {.Interval = 50}
+            AddHandler t.Tick, Sub()
+                                   For Each box As Form In Application.OpenForms.Cast(Of Form).ToList
+                                       If box Is form Then Continue For
+                                       Dim named As ComboBox = box.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
+                                       named.Text = file
+                                       box.AcceptButton.PerformClick()
+                                   Next
+                               End Sub
+            t.Start()
+            CType(Ctl("Button1"), Button).PerformClick()
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A mouse press on PictureBox1 at (x, y).
+    ''' </summary>
+    Private Sub Press(x As Integer, y As Integer)
+        GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Ctl("PictureBox1"), {New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)})
     End Sub
 
     Private Function Ctl(name As String) As Control
@@ -135,28 +153,43 @@ Public Class Form1Tests
     <Fact>
     Public Sub CropSavesTheRegionBetweenTwoClicks()
         Pick("4.照片裁剪")
-        ChosenPhoto()
-        Dim mouseDown As MethodInfo = GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance)
-        mouseDown.Invoke(Ctl("PictureBox1"), {New MouseEventArgs(MouseButtons.Left, 1, 10, 20, 0)})
-        mouseDown.Invoke(Ctl("PictureBox1"), {New MouseEventArgs(MouseButtons.Left, 1, 60, 100, 0)})
+        ' Ignored: no photo yet.
+        Press(10, 20)
+        ChosenPhoto("p.jpg")
+        ' The lower-right corner first. The region lies in the white half of the box.
+        Press(60, 100)
+        Press(10, 20)
         Click("Button2")
-        Using saved As Image = Image.FromFile(Path.Combine(folder, "裁剪的-p.jpg"))
+        Using saved As New Bitmap(Path.Combine(folder, "裁剪的-p.jpg"))
             Assert.Equal(New Size(50, 80), saved.Size)
+            Assert.True(saved.GetPixel(45, 75).G > 200)
         End Using
     End Sub
 
     <Fact>
-    Public Sub ScaleToAWidthKeepsTheBoxProportions()
+    Public Sub CropOfANewPhotoNeedsTwoNewCorners()
+        Pick("4.照片裁剪")
+        ChosenPhoto("p.jpg")
+        Press(10, 20)
+        Press(60, 100)
+        ChosenPhoto("q.jpg")
+        Assert.False(Ctl("Button2").Enabled)
+        ' A double-click sets both corners at one point: nothing to crop.
+        Press(30, 30)
+        Press(30, 30)
+        Click("Button2")
+        Assert.False(File.Exists(Path.Combine(folder, "裁剪的-q.jpg")))
+    End Sub
+
+    <Fact>
+    Public Sub ScaleToAWidthKeepsThePhotoProportions()
         Pick("5.照片缩放")
-        ChosenPhoto()
-        Chosen("ok", True)
-        Ctl("Button2").Enabled = True
+        ChosenPhoto("p.jpg")
         Ctl("TextBox1").Text = "100"
         Ctl("TextBox2").Text = ""
         Click("Button2")
-        Dim box As PictureBox = Ctl("PictureBox1")
         Using saved As Image = Image.FromFile(Path.Combine(folder, "缩放的-p.jpg"))
-            Assert.Equal(New Size(100, CInt(100 * box.Height / box.Width)), saved.Size)
+            Assert.Equal(New Size(100, 133), saved.Size)
         End Using
     End Sub
 
