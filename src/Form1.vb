@@ -607,8 +607,7 @@ Public Class Form1
                     Dim MyImage As Image = Image.FromFile(selFile)
                     Dim nWidth As Integer = MyImage.Width
                     Dim nHeight As Integer = MyImage.Height
-                    MyImage.Dispose()
-                    PictureBox1.Image = Image.FromFile(selFile)
+                    PictureBox1.Image = MyImage
                     ' A new photo starts with no corners and nothing to save.
                     P1 = Point.Empty : P2 = Point.Empty
                     Button2.Enabled = False
