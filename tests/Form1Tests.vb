@@ -38,18 +38,10 @@ Public Class Form1Tests
             g.FillRectangle(Brushes.White, 0, 0, 150, 400)
             bmp.Save(file, Imaging.ImageFormat.Jpeg)
         End Using
-        Using t As New Timer With {.Interval = 50}
-            AddHandler t.Tick, Sub()
-                                   For Each box As Form In Application.OpenForms.Cast(Of Form).ToList
-                                       If box Is form Then Continue For
-                                       Dim named As ComboBox = box.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
-                                       named.Text = file
-                                       box.AcceptButton.PerformClick()
-                                   Next
-                               End Sub
-            t.Start()
-            CType(Ctl("Button1"), Button).PerformClick()
-        End Using
+        Answering("Button1", Sub(box)
+                                 box.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = file
+                                 box.AcceptButton.PerformClick()
+                             End Sub)
     End Sub
 
     ''' <summary>
@@ -68,21 +60,29 @@ Public Class Form1Tests
     End Sub
 
     ''' <summary>
-    ''' Clicks a button. A MsgBox it opens is modal: a Forms Timer reads its text and closes it.
+    ''' Clicks a button. A dialog it opens is modal: a Forms Timer hands it to answer.
     ''' </summary>
-    Private Function Click(button As String) As List(Of String)
-        Dim texts As New List(Of String)
+    Private Sub Answering(button As String, answer As Action(Of Form))
         Using t As New Timer With {.Interval = 50}
             AddHandler t.Tick, Sub()
                                    For Each box As Form In Application.OpenForms.Cast(Of Form).ToList
-                                       If box Is form Then Continue For
-                                       texts.Add(box.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box))
-                                       box.Close()
+                                       If box IsNot form Then answer(box)
                                    Next
                                End Sub
             t.Start()
             CType(Ctl(button), Button).PerformClick()
         End Using
+    End Sub
+
+    ''' <summary>
+    ''' Clicks a button and returns the texts of the MsgBoxes it opens, each closed.
+    ''' </summary>
+    Private Function Click(button As String) As List(Of String)
+        Dim texts As New List(Of String)
+        Answering(button, Sub(box)
+                              texts.Add(box.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box))
+                              box.Close()
+                          End Sub)
         Return texts
     End Function
 
