@@ -23,12 +23,12 @@ Public Class Form1
     Dim ok As Boolean
 
     Private Sub ListBox1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ListBox1.SelectedIndexChanged
-        Dim fileName As String = ListBox1.Items(ListBox1.SelectedIndex).ToString
+        Dim toolName As String = ListBox1.Items(ListBox1.SelectedIndex).ToString
         ListBox2.Enabled = False
         ListBox2.Enabled = False
         PictureBox1.Visible = False
         PictureBox2.Visible = False
-        Select Case fileName
+        Select Case toolName
             Case "PDF转WORD"
 
             Case "1.文件批量改名"
@@ -170,8 +170,8 @@ Public Class Form1
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
         ProgressBar1.Value = 0
-        Dim fileName As String = ListBox1.Items(ListBox1.SelectedIndex).ToString
-        Select Case fileName
+        Dim toolName As String = ListBox1.Items(ListBox1.SelectedIndex).ToString
+        Select Case toolName
             Case "PDF转WORD"
 
             Case "1.文件批量改名"
@@ -448,7 +448,7 @@ Public Class Form1
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         If ListBox1.SelectedIndex = -1 Then Exit Sub
         ProgressBar1.Value = 0
-        Dim fileName As String = ListBox1.Items(ListBox1.SelectedIndex).ToString
+        Dim toolName As String = ListBox1.Items(ListBox1.SelectedIndex).ToString
         Dim ofd As New OpenFileDialog With {
             .InitialDirectory = My.Computer.FileSystem.SpecialDirectories.MyPictures,
             .Multiselect = False,
@@ -459,7 +459,7 @@ Public Class Form1
             .RootFolder = Environment.SpecialFolder.Desktop,
             .ShowNewFolderButton = True
         }
-        Select Case fileName
+        Select Case toolName
             Case "PDF转WORD"
             Case "1.文件批量改名"
                 fbd.Description = "选择源文件夹"
