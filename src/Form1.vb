@@ -136,7 +136,7 @@ Public Class Form1
         Dim Height As Integer = PictureBox1.Height
         Dim bmp As New Bitmap(Width, Height) '新建空白图片  
         Dim g As Graphics = Graphics.FromImage(bmp) '声明画布  
-        Dim p As New Pen(Color.Red, 1S)
+        Dim p As New Pen(Color.Red, 1)
 
         Dim bm As Image = Image.FromFile(selFile)  '载入图片。
         g.DrawImage(bm, 0, 0, Width, Height) '画图  
@@ -198,7 +198,6 @@ Public Class Form1
                     Next
                 End If
                 Dim Str As String = Nothing
-                Dim Fs As System.Collections.ObjectModel.ReadOnlyCollection(Of String) = My.Computer.FileSystem.GetFiles(selFolder, FileIO.SearchOption.SearchTopLevelOnly, New String() {"*.*"})
                 Dim OldList As String = TextBox1.Text
                 If OldList = "" Then
                     MsgBox("左边文本框不能为空！", MsgBoxStyle.ApplicationModal)
@@ -263,7 +262,7 @@ Public Class Form1
                 ' Only top-level files are read. Full paths are joined, then the folder prefix is
                 ' removed: "C:\a\x.txt" → "x.txt".
                 Dim files As String() = Directory.GetFiles(selFolder)
-                Str = Join(files.ToArray, vbCrLf)
+                Str = Join(files, vbCrLf)
                 Str = Str.Replace(selFolder & Path.DirectorySeparatorChar, "")
                 TextBox1.Text = Str
             Case "4.照片裁剪"
@@ -604,10 +603,7 @@ Public Class Form1
                     selFile = ofd.FileName
                     ' Keeps the trailing separator, which the save paths rely on.
                     selFolder = Mid(selFile, 1, InStrRev(selFile, Path.DirectorySeparatorChar))
-                    Dim MyImage As Image = Image.FromFile(selFile)
-                    Dim nWidth As Integer = MyImage.Width
-                    Dim nHeight As Integer = MyImage.Height
-                    PictureBox1.Image = MyImage
+                    PictureBox1.Image = Image.FromFile(selFile)
                     ' A new photo starts with no corners and nothing to save.
                     P1 = Point.Empty : P2 = Point.Empty
                     Button2.Enabled = False
